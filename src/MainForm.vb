@@ -25,6 +25,8 @@ Public Class MainForm
         Dim sSb As New Text.StringBuilder
         sSb.Append("SP ID, FirstName, MiddleName, LastName, Title, HireDate, Bonus, SalesQuota, SalesYTD, SalesLastYear" & vbCrLf)
 
+        dgvSalesPersons.Visible = False
+        txtOutput.Visible = True
         If chkUseMapConnection.Checked = True Then      ' Map connection
             Dim sMapConn As String
             sMapConn = System.Configuration.ConfigurationManager. _
@@ -84,8 +86,6 @@ Public Class MainForm
 
         Else    ' QUERY implementation
             Using context As New AdventureWorksV3
-                dgvSalesPersons.Visible = False
-                txtOutput.Visible = True
                 Dim objectQuery1 = context.GetQuery(Of SalesPerson)("SalesPerson")
                 ' A read-only listing, so the results are not attached to the context.
                 objectQuery1.MergeOption = MergeOption.NoTracking
