@@ -93,15 +93,12 @@ Namespace Global.System.Data.Objects
                 Dim values = entity.CurrentValues()
                 If values.Any(Function(pair) Not Equals(pair.Value, entity.OriginalValues(pair.Key))) Then
                     Dim keyName As String = entity.Key.KeyValues(0).Key
-                    Using command As DbCommand = Connection.StoreConnection.CreateCommand()
+                    Using command = Connection.StoreConnection.CreateCommand()
                         command.CommandText = "UPDATE " & entity.GetType().Name & " SET " & _
                             String.Join(", ", values.Keys.Select(Function(name) name & " = @" & name)) & _
                             " WHERE " & keyName & " = @" & keyName
                         For Each pair In values
-                            Dim parameter As DbParameter = command.CreateParameter()
-                            parameter.ParameterName = pair.Key
-                            parameter.Value = If(pair.Value, DBNull.Value)
-                            command.Parameters.Add(parameter)
+                            command.Parameters.AddWithValue(pair.Key, If(pair.Value, DBNull.Value))
                         Next
                         command.ExecuteNonQuery()
                     End Using
