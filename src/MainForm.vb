@@ -199,10 +199,12 @@ Public Class MainForm
 
                 ' switch to QUERY implementation
                 Dim objectQuery1 = context.GetQuery(Of SalesPerson)("SalesPerson")
-                For Each sp As SalesPerson In objectQuery1
-                    sp.Bonus += 1000
-                Next
-                context.SaveChanges()
+                If decAdjustBonus <> 0 Then
+                    For Each sp As SalesPerson In objectQuery1
+                        sp.Bonus += 1000
+                    Next
+                    context.SaveChanges()
+                End If
                 dgvSalesPersons.DataSource = objectQuery1.ToList
             End If
 
@@ -263,10 +265,12 @@ Public Class MainForm
                         .DefaultCellStyle.Format = "C0"
                         .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                     End With
-                    ' This needs at least one row; the default selection in column 0 is moved to
-                    ' the ID column, which is shown first.
-                    .Item(0, 0).Selected = False
-                    .Item(.Columns("SalesPersonID").Index, 0).Selected = True
+                    ' With at least one row, the default selection in column 0 is moved to the
+                    ' ID column, which is shown first.
+                    If .Rows.Count > 0 Then
+                        .Item(0, 0).Selected = False
+                        .Item(.Columns("SalesPersonID").Index, 0).Selected = True
+                    End If
                 End With
             End If
 

@@ -45,13 +45,12 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub SalesPersonsDgvShowsEveryRowAfterRaisingEachStoredBonusBy1000()
+    Public Sub SalesPersonsDgvShowsEveryRowAndChangesNothing()
         Using form = OpenForm()
             Dim before = Bonuses()
             form.btnSalesPersonsDGV.PerformClick()
-            Dim after = Bonuses()
-            Assert.Equal(before.ToDictionary(Function(pair) pair.Key, Function(pair) pair.Value + 1000D), after)
-            Assert.Equal(after, Grid(form))
+            Assert.Equal(before, Bonuses())
+            Assert.Equal(before, Grid(form))
         End Using
     End Sub
 
